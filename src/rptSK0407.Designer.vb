@@ -1,0 +1,2 @@
+Partial Public Class rptSK0407
+End Class
