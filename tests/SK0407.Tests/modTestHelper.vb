@@ -12,6 +12,7 @@ Public Module modTestHelper
     Public gHandlers As New Queue(Of Action(Of Form))
     Private WithEvents mTimer As Timer
     Private mMain As Form
+    Private mlstBusy As New List(Of Form)
 
     ''' <summary>見本DBとINIを一時フォルダへ複製し、共通設定の接続先をそこへ向ける</summary>
     Public Function fncSetupEnv() As String
@@ -60,16 +61,22 @@ Public Module modTestHelper
     ''' <summary>モーダル画面が開いていれば、用意した応答で閉じる</summary>
     Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList
-            If frm Is mMain OrElse Not frm.Visible OrElse Not frm.Modal Then Continue For
+            '応答中の画面（応答内の DoEvents での再入）は飛ばす：閉じる前の同じ画面へ次の応答を渡さないため
+            If frm Is mMain OrElse mlstBusy.Contains(frm) OrElse Not frm.Visible OrElse Not frm.Modal Then Continue For
             Dim fld As FieldInfo = frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If fld IsNot Nothing Then gMessages.Add(CStr(fld.GetValue(frm)))
-            If gHandlers.Count > 0 Then
-                gHandlers.Dequeue()(frm)
-            ElseIf fld IsNot Nothing Then
-                frm.DialogResult = If(frm.Controls.Cast(Of Control).Any(Function(c) c.Text.Contains("Yes") OrElse c.Text.Contains("はい")), DialogResult.Yes, DialogResult.OK)
-            Else
-                frm.Close()
-            End If
+            mlstBusy.Add(frm)
+            Try
+                If gHandlers.Count > 0 Then
+                    gHandlers.Dequeue()(frm)
+                ElseIf fld IsNot Nothing Then
+                    frm.DialogResult = If(frm.Controls.Cast(Of Control).Any(Function(c) c.Text.Contains("Yes") OrElse c.Text.Contains("はい")), DialogResult.Yes, DialogResult.OK)
+                Else
+                    frm.Close()
+                End If
+            Finally
+                mlstBusy.Remove(frm)
+            End Try
             Exit For
         Next
     End Sub
@@ -79,6 +86,33 @@ Public Module modTestHelper
         ctl.GetType.GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {New KeyEventArgs(key)})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>明細シートでキーを押す（スタンドインの ProcessCmdKey と同じ fncKey へ）</summary>
+    Public Sub subSheetKey(ByVal sheet As Control, ParamArray keys() As Keys)
+        For Each key As Keys In keys
+            sheet.GetType.GetMethod("fncKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(sheet, {key})
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>応答：マスター検索の一覧でコード strCD の行を選んで Enter</summary>
+    Public Function fncPick(ByVal strCD As String) As Action(Of Form)
+        Return Sub(frm)
+                   Dim lst As ListView = CType(frm.Controls.Find("lstData", True)(0), ListView)
+                   For Each itm As ListViewItem In lst.Items
+                       itm.Selected = (itm.Text = strCD)
+                   Next
+                   subKey(lst, Keys.Enter)
+               End Sub
+    End Function
+
+    ''' <summary>応答：パスワード画面へ strPass を入れて OK</summary>
+    Public Function fncPass(ByVal strPass As String) As Action(Of Form)
+        Return Sub(frm)
+                   frm.Controls.Find("txtPass", True)(0).Text = strPass
+                   CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick()
+               End Sub
+    End Function
 
     ''' <summary>画面の Private 処理を呼ぶ</summary>
     Public Function fncCall(ByVal obj As Object, ByVal strName As String, ParamArray args() As Object) As Object
