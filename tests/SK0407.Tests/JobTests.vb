@@ -58,6 +58,24 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J2_未登録の担当者は名称に示し検索を開く()
+        Dim strIni As String = Path.Combine(fncSetupEnv(), "INI", "共通設定.xml")
+        File.WriteAllText(strIni, File.ReadAllText(strIni).Replace("<Xml担当者>1<", "<Xml担当者>8<"))
+        Dim strTitle As String = ""
+        gHandlers.Enqueue(Sub(f)
+                              strTitle = f.Text
+                              f.Close()
+                          End Sub)
+        Dim frm As frmSK0407 = fncOpenForm(False)
+        Try
+            Assert.Equal("担当者検索", strTitle)
+            Assert.Equal("担当者未登録", frm.CntHP.mcntHP_NAME(9))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J3_新規伝票を入力してF12で登録する()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
@@ -126,6 +144,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J3_キー項目の未登録と伝票番号の空はエラー()
+        Dim frm As frmSK0407 = fncOpenForm()
+        Try
+            frm.cboKUBUN.SelectedIndex = 0
+            For Each str() As String In {({"99", "1", "1", "1"}), ({"1", "9", "1", "1"}), ({"1", "1", "8", "1"}), ({"1", "1", "1", ""}), ({"1", "1", "1", "0"})}
+                frm.txt振替種別.Text = str(0)
+                frm.txtTenpo.Text = str(1)
+                frm.txtTanto.Text = str(2)
+                frm.txtDenp.Text = str(3)
+                subKey(frm.txtDenp, Keys.Enter)
+            Next
+            Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
+            Assert.Equal({"振替種別の登録がありません", "店舗番号の登録がありません", "担当者番号の登録がありません",
+                          "伝票番号の入力がありません"}, gMessages)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J4_変更で伝票を読込み数量を書換える()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
@@ -146,6 +184,41 @@ Public Class JobTests
             Assert.Equal("伝票番号 :   200 を変更登録しました。", frm.CntFP.mcntFPstrMsg)
             Assert.Equal(1, fncCount("SELECT COUNT(*) FROM IDOTZ WHERE DENP = 200 AND DELDATE = 0"))
             Assert.Equal(1, fncCount("SELECT COUNT(*) FROM IDOTZ WHERE DENP = 200 AND KOSU = 5 AND UKEI = 19500"))
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub J4_パスワード違いはモードそのまま_同じ番号の伝票が複数ならF11で選ぶ()
+        Dim frm As frmSK0407 = fncOpenForm()
+        Try
+            gintIni伝票変更Pass = 1234
+            gHandlers.Enqueue(fncPass("1"))
+            frm.CntFP.cntFkey_Down_Chk(7)
+            Assert.Equal(処理Mode.新規, genmMode)
+            gHandlers.Enqueue(fncPass("1234"))
+            frm.CntFP.cntFkey_Down_Chk(7)
+            Assert.Equal(処理Mode.変更, genmMode)
+
+            RuleTests.fncIns(11, 600, 20261201, 0, 4901234567894, 4512345678906)
+            RuleTests.fncIns(11, 600, 20261202, 0, 4512345678913)
+            frm.txtSDate.Text = "2026/12/14"
+            subKeys(frm, "600")
+            Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
+            Assert.Equal({"この振替伝票は複数あります。  F11 検索 で選択して下さい。" & vbCrLf & "処理を中止します"}, gMessages)
+
+            Dim intItems As Integer
+            gHandlers.Enqueue(Sub(f)
+                                  Dim lst As ListView = CType(f.Controls.Find("lstData", True)(0), ListView)
+                                  intItems = lst.Items.Count
+                                  subKey(lst, Keys.Enter)           '先頭：伝票日付の新しい方
+                              End Sub)
+            frm.CntFP.cntFkey_Down_Chk(11)
+            Assert.Equal(2, intItems)
+            Assert.Equal("2026/12/02", frm.txtDDate.Text)
+            Assert.Equal(2, frm.mrsMEISAI.MaxMRows)
+            Assert.Equal("4512345678913", CStr(frm.mrsMEISAI(0, "JAN").Value))
         Finally
             frm.Close()
         End Try

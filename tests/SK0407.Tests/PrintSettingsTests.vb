@@ -43,7 +43,9 @@ Public Class PrintSettingsTests
             Assert.Matches("伝票番号 +102(.|\n)*振替種別 +2 +店間移動入(.|\n)*\n  1  4900000000016 (.|\n)*合　計 +1 点 +1,000 +2,000", lstPages(1))
             Assert.Equal(3, fncCount("SELECT COUNT(*) FROM IDOTZ WHERE DENPR = 2"))
             frm.CntFP.cntFkey_Down_Chk(9)
-            Assert.Equal({"印刷する伝票はありません。"}, gMessages)
+            frm.CntFP.cntFkey_Down_Chk(7)                   '変更モードで伝票を表示せずに印刷
+            frm.CntFP.cntFkey_Down_Chk(9)
+            Assert.Equal({"印刷する伝票はありません。", "印刷する伝票データを検索、選択し、 表示してから行います。"}, gMessages)
         Finally
             frm.Close()
         End Try

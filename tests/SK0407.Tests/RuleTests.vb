@@ -161,7 +161,7 @@ Public Class RuleTests
         dtb.Rows.Add(3, "秋  ")
         Assert.Equal({"秋", "未登録", "未登録"}, {fncGetNM_MyTable(dtb, "3"), fncGetNM_MyTable(dtb, 4), fncGetNM_MyTable(dtb, "x")})
         Assert.Equal({20261215L, 0L}, {fncCheck_CLng("2026/12/15"), fncCheck_CLng("")})
-        Assert.Equal(0, fncCheck_CInt("99999999999"))
+        Assert.Equal({20261215, 0}, {fncCheck_CInt("2026/12/15"), fncCheck_CInt("99999999999")})
     End Sub
 
     <Fact>
@@ -171,6 +171,20 @@ Public Class RuleTests
         Assert.Equal(1359D, fncGet税込額(1235, 1, 10))
         Assert.Equal({1355D, -1355D}, {fncGet税込額(1231, 2, 20), fncGet税込額(-1231, 2, 20)})
         Assert.Equal(1231D, fncGet税込額(1231, 2, 30))
+    End Sub
+#End Region
+
+#Region "画面定義"
+    <Fact>
+    Public Sub 画面定義_項目行を各欄へ展開し_欄の足りない行は例外()
+        Using frm As New frmSK0407
+            fncCall(frm, "sub各項目定義変換処理", "店舗,2,1,3,0,1, 5 ,見出 ,ガイド ".Split(","c), ctrl店舗)
+            With gudt項目Data(ctrl店舗)
+                Assert.Equal({"店舗", "5", "見出", "ガイド"}, {.strName, .strNewSet, .strMemo1, .strMemo2})
+                Assert.Equal({2, 1, 3, 0, 1}, {.intLevel, .intInit, .intIndex, .intTabStop, .intFocus})
+            End With
+            Assert.ThrowsAny(Of Exception)(Sub() fncCall(frm, "sub各項目定義変換処理", "店舗,1,0".Split(","c), ctrl店舗))
+        End Using
     End Sub
 #End Region
 
