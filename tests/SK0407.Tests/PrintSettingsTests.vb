@@ -16,12 +16,6 @@ Public Class PrintSettingsTests
         Return Nothing
     End Function
 
-    '*** 明細シートへキーを押す（代替シートのキー処理）
-    Private Shared Sub subSheetKey(ByVal frm As frmSK0407, ByVal key As Keys)
-        frm.mrsMEISAI.GetType.GetMethod("fncKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.mrsMEISAI, {key})
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub J7_印刷待ちの伝票をプレビューし印刷済にする()
         Dim frm As frmSK0407 = fncOpenForm()
@@ -96,7 +90,7 @@ Public Class PrintSettingsTests
             subKey(frm.txtDenp, Keys.Enter)
             Assert.Equal("JAN", frm.mrsMEISAI.ActiveCellKey)
             frm.mrsMEISAI.ActiveCell.Text = "490123456789"
-            subSheetKey(frm, Keys.End)
+            subSheetKey(frm.mrsMEISAI, Keys.End)
             Assert.Equal("4901234567894", frm.mrsMEISAI.ActiveCell.Text)
 
             Dim intRows As Integer
@@ -106,7 +100,7 @@ Public Class PrintSettingsTests
                                   fncFind(f, "txtFind").Text = "スニーカー"
                                   f.GetType.GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Message, Keys.Enter})
                               End Sub)
-            subSheetKey(frm, Keys.Home)
+            subSheetKey(frm.mrsMEISAI, Keys.Home)
             Assert.Equal(6, intRows)
             Assert.Equal("4512345678913", CStr(frm.mrsMEISAI(0, "JAN").Value))
             Assert.Equal("KOSU", frm.mrsMEISAI.ActiveCellKey)
