@@ -2,10 +2,10 @@
 # SK0407 起動：必要なパッケージの導入、ビルド、見本データベースの作成、Mono で実行（画面が無い時は Xvfb）
 set -e
 cd "$(dirname "$0")"
-command -v mono >/dev/null && command -v xvfb-run >/dev/null && command -v sqlite3 >/dev/null || {
+command -v mono >/dev/null && command -v xvfb-run >/dev/null && command -v sqlite3 >/dev/null && fc-list :lang=ja 2>/dev/null | grep -q . || {
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-devel libmono-system-windows-forms4.0-cil \
-    libmono-sqlite4.0-cil libsqlite3-0 sqlite3 xvfb xauth >/dev/null
+    libmono-sqlite4.0-cil libsqlite3-0 sqlite3 xvfb xauth fonts-ipafont-gothic >/dev/null
 }
 dotnet build src/SK0407.vbproj -c Release -v q -nologo
 cd src/bin/Release/net48

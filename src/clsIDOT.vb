@@ -199,11 +199,17 @@ Namespace clsIDOT
             Return fncTran(Sub(objTx) subDelete(objTx, 0))
         End Function
 
-        '*** 印刷待ち（DENPR 1）の伝票を印刷済（2）に
+        '*** 印刷した伝票（gdtbPrint の行）のうち印刷待ち（DENPR 1）を印刷済（2）に
         Public Function FncIdotz_Update_DENPR(ByVal intFrom As Integer, ByVal intTo As Integer) As Boolean
-            Return fncTran(Sub(objTx) fncCmd("UPDATE IDOTZ SET DENPR = 2, PGMID = :PGMID WHERE KAISYA = :KAISYA" &
-                                             " AND KUBN BETWEEN :KFROM AND :KTO AND DENPR = 1 AND DELDATE = 0", objTx,
-                                             "PGMID", mstrPGMID, "KAISYA", mintKaisya, "KFROM", intFrom, "KTO", intTo).ExecuteNonQuery())
+            Return fncTran(Sub(objTx)
+                               For Each dtr As DataRow In gdtbPrint.Rows
+                                   Call fncCmd("UPDATE IDOTZ SET DENPR = 2, PGMID = :PGMID WHERE KAISYA = :KAISYA" &
+                                          " AND KUBN BETWEEN :KFROM AND :KTO AND KUBN = :KUBN AND TENPO = :TENPO" &
+                                          " AND DDATE = :DDATE AND DENP = :DENP AND DENPR = 1 AND DELDATE = 0", objTx,
+                                          "PGMID", mstrPGMID, "KAISYA", mintKaisya, "KFROM", intFrom, "KTO", intTo, "KUBN", dtr("KUBN"),
+                                          "TENPO", dtr("TENPO"), "DDATE", dtr("DDATE"), "DENP", dtr("DENP")).ExecuteNonQuery()
+                               Next
+                           End Sub)
         End Function
 #End Region
 

@@ -168,14 +168,6 @@ Partial Public Class frmSK0407
         ' stay in the same order as the table rows.
         txt振替種別.Text = gdtbSNAME.Rows(cbo振替種別.SelectedIndex)("CD").ToString()
         Me.lbl振替種別NM.Text = gdtbSNAME.Rows(cbo振替種別.SelectedIndex)("NM").ToString()
-        '--- 22/09/24 ADD START E.250 K-20220706-001割増入力仕様変更対応
-        cbo振替種別.Width -= lbl振替種別NM.Width
-        '--- 22/09/24 ADD  E.END
-        If txtTenpo.Enabled Then
-            txtTenpo.Focus()
-        Else
-            txtTanto.Focus()
-        End If
     End Sub
 
     Private Sub cboTenpo_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -200,10 +192,6 @@ Partial Public Class frmSK0407
         ' stay in table row order.
         txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex)("CD").ToString()
         lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex)("NM").ToString()
-        '--- 22/09/24 ADD START E.250 K-20220706-001割増入力仕様変更対応
-        cboTenpo.Width -= lblTenpoNM.Width
-        '--- 22/09/24 ADD  E.END
-        txtTanto.Focus()
     End Sub
 
     Private Sub cboTanto_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -228,11 +216,6 @@ Partial Public Class frmSK0407
         ' stay in table row order.
         txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("CD").ToString()
         lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("NM").ToString()
-        '--- 22/09/24 ADD START E.250 K-20220706-001割増入力仕様変更対応
-        cboTanto.Width -= lblTantoNM.Width
-        '--- 22/09/24 ADD  E.END
-
-        txtBiko.Focus()
     End Sub
 
     Private Sub txtSDate_DoubleClick(ByVal sender As Object, _

@@ -114,6 +114,28 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J3_振替種別_店舗_担当者はコンボから続けて選べる()
+        Dim frm As frmSK0407 = fncOpenForm()
+        Try
+            Dim cbos() As ComboBox = {frm.cbo振替種別, frm.cboTenpo, frm.cboTanto}
+            Dim ctls() As Control = {frm.txt振替種別, frm.txtTenpo, frm.txtTanto}
+            For i As Integer = 0 To 2
+                Dim intWidth As Integer = cbos(i).Width
+                For Each intIdx As Integer In {0, 1}
+                    fncCall(cbos(i), "OnDropDown", EventArgs.Empty)
+                    cbos(i).SelectedIndex = intIdx
+                    fncCall(cbos(i), "OnSelectionChangeCommitted", EventArgs.Empty)
+                    fncCall(cbos(i), "OnDropDownClosed", EventArgs.Empty)
+                    Assert.Equal(intWidth, cbos(i).Width)
+                Next
+                Assert.Equal("2", ctls(i).Text)
+            Next
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J3_キー未入力_明細無し_既存伝票_商品未登録_同一JANはエラー()
         Dim frm As frmSK0407 = fncOpenForm()
         Try

@@ -22,6 +22,8 @@ Public Class PrintSettingsTests
         Try
             RuleTests.fncIns(11, 101, 20261215, 1, 4901234567894, 4512345678906)
             RuleTests.fncIns(12, 102, 20261215, 1, 4900000000016)
+            RuleTests.fncIns(11, 103, 20261215, 1, 4900000000016)
+            Call New System.Data.OracleClient.OracleCommand("UPDATE IDOTZ SET TENPO = 2 WHERE DENP = 103", gobjCommDB.mcnnMate).ExecuteNonQuery()
             Dim lstPages As New List(Of String)
             gHandlers.Enqueue(Sub(f)
                                   For Each p In CType(f, frmViewSK0407).Viewer1.Document.Pages
@@ -36,7 +38,12 @@ Public Class PrintSettingsTests
                            "合　計 +3 点 +3,000 +6,000", lstPages(0))
             Assert.Matches("伝票番号 +102(.|\n)*振替種別 +2 +店間移動入(.|\n)*\n  1  4900000000016 (.|\n)*合　計 +1 点 +1,000 +2,000", lstPages(1))
             Assert.Equal(3, fncCount("SELECT COUNT(*) FROM IDOTZ WHERE DENPR = 2"))
+            Assert.Equal(1, fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = 103"))   '他店の印刷待ちは残る
             frm.CntFP.cntFkey_Down_Chk(9)
+            gHandlers.Enqueue(Sub(f) CType(fncFind(f, "印刷"), Button).PerformClick())
+            frm.txtTenpo.Text = "2"
+            frm.CntFP.cntFkey_Down_Chk(9)
+            Assert.Equal(2, fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = 103"))
             frm.CntFP.cntFkey_Down_Chk(7)                   '変更モードで伝票を表示せずに印刷
             frm.CntFP.cntFkey_Down_Chk(9)
             Assert.Equal({"印刷する伝票はありません。", "印刷する伝票データを検索、選択し、 表示してから行います。"}, gMessages)

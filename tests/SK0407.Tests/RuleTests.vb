@@ -84,13 +84,16 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub IDOT_印刷済更新は印刷待ちの有効な伝票だけ()
+    Public Sub IDOT_印刷済更新は印刷した伝票の印刷待ちの有効な行だけ()
         subDB()
         fncIns(11, 20, 20261201, 1, 4901234567894)
         fncIns(12, 21, 20261201, 0, 4901234567894)
         Assert.True(fncIns(12, 22, 20261201, 1, 4901234567894).FncIdotz_Delete_Syori())
+        fncIns(11, 23, 20261201, 1, 4901234567894)          '印刷していない伝票
+        gdtbPrint = New DataTable
+        gobjIDOTZ.FncSQL_DataTable_EXEC("SELECT KUBN, TENPO, DDATE, DENP FROM IDOTZ WHERE DENP IN (20, 21, 22)", gdtbPrint)
         Assert.True(New clsIDOT.ClsIDOT With {.mintKaisya = 1, .mstrPGMID = "SK0407"}.FncIdotz_Update_DENPR(11, 12))
-        Assert.Equal({2, 0, 1}, From i In {20, 21, 22} Select fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = " & i))
+        Assert.Equal({2, 0, 1, 1}, From i In {20, 21, 22, 23} Select fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = " & i))
     End Sub
 
     <Fact>
