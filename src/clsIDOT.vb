@@ -202,7 +202,7 @@ Namespace clsIDOT
         '*** 印刷した伝票（gdtbPrint の行）のうち印刷待ち（DENPR 1）を印刷済（2）に
         Public Function FncIdotz_Update_DENPR(ByVal intFrom As Integer, ByVal intTo As Integer) As Boolean
             Return fncTran(Sub(objTx)
-                               For Each dtr As DataRow In gdtbPrint.Rows
+                               For Each dtr As DataRow In gdtbPrint.DefaultView.ToTable(True, "KUBN", "TENPO", "DDATE", "DENP").Rows
                                    Call fncCmd("UPDATE IDOTZ SET DENPR = 2, PGMID = :PGMID WHERE KAISYA = :KAISYA" &
                                           " AND KUBN BETWEEN :KFROM AND :KTO AND KUBN = :KUBN AND TENPO = :TENPO" &
                                           " AND DDATE = :DDATE AND DENP = :DENP AND DENPR = 1 AND DELDATE = 0", objTx,
