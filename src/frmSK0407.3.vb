@@ -448,7 +448,7 @@ Partial Public Class frmSK0407
 
     Private Sub txt振替種別_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt振替種別.Validated
         lbl振替種別NM.Text = fncGetNM_MyTable(gdtbSNAME, fncCheck_CInt(txt振替種別.Text))
-        lblTenpoNM.Refresh()
+        lbl振替種別NM.Refresh()
     End Sub
 
     Private Sub txtTenpo_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTenpo.Validated

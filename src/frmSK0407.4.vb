@@ -562,8 +562,8 @@ Partial Public Class frmSK0407
             Return "アイテム 未登録"
         End If
 
-        ' A product tax class of 9 is replaced by the department's class before use, so only 0, 1
-        ' and 2 reach the price selection below.
+        ' A product tax class of 9 is replaced by the department's class before use. Any class
+        ' other than 0, 1 and 2 rejects the product.
         If gobjSYOHN.mudtSYOHN(0).mintSIRTAX = 9 Then
             gobjSYOHN.mudtSYOHN(0).mintSIRTAX = gobjBumon.mudtBUMON(0).mintSIRTAX
         End If
@@ -577,6 +577,7 @@ Partial Public Class frmSK0407
                 gudtIniValue(intMRow + 1).decUKINN = gobjSYOHN.mudtSYOHN(0).mdecUKINS
             Case Else
                 strMsg = gstrMsg税区分不正
+                Return strMsg
         End Select
         ' Both the tax-exclusive and tax-inclusive master prices are kept per row. subCell_DKIN
         ' and subCell_UKIN compare against them to decide whether to reuse or recalculate.

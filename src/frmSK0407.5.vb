@@ -146,19 +146,19 @@ Partial Public Class frmSK0407
                 gobjSYOHN.mudtSYOHN(0).mlngCD = .lngJAN
                 If gobjSYOHN.fnc商品_get() = True Then
                     .strNAME = gobjSYOHN.mudtSYOHN(0).mstrNM
+                    .intKIKAKCD1 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD1
+                    .intKIKAKCD2 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD2
+                    .intKIKAKCD3 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD3
+                    .intKIKAKCD4 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD4
+                    .intKIKAKCD5 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD5
+                    .intKIKAKCD6 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD6
+                    .intHINKUBN1 = gobjSYOHN.mudtSYOHN(0).mintHINKUBN1
+                    .intHINKUBN2 = gobjSYOHN.mudtSYOHN(0).mintHINKUBN2
+                    .intGENKA = gobjSYOHN.mudtSYOHN(0).mintGENKA
+                    .intPRES = gobjSYOHN.mudtSYOHN(0).mintPRES
                 Else
                     .strNAME = gstrMsg商品未登録
                 End If
-                .intKIKAKCD1 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD1
-                .intKIKAKCD2 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD2
-                .intKIKAKCD3 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD3
-                .intKIKAKCD4 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD4
-                .intKIKAKCD5 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD5
-                .intKIKAKCD6 = gobjSYOHN.mudtSYOHN(0).mintKIKAKCD6
-                .intHINKUBN1 = gobjSYOHN.mudtSYOHN(0).mintHINKUBN1
-                .intHINKUBN2 = gobjSYOHN.mudtSYOHN(0).mintHINKUBN2
-                .intGENKA = gobjSYOHN.mudtSYOHN(0).mintGENKA
-                .intPRES = gobjSYOHN.mudtSYOHN(0).mintPRES
 
                 .intJAN_Out_Flag = 0
                 .intJAN_In_Flag = 0

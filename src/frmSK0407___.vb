@@ -62,11 +62,11 @@ Partial Public Class frmSK0407
 
 		'***担当者の処理　初期表示処理
 		'担当者取得
-		Call subTANTO_Get(False)
-
 		' subTANTO_Get reads the staff code from header slot 8, so the configured staff code must
 		' be placed there before the first check.
 		CntHP.mcntHP_NAME(8) = glngIni担当者.ToString
+		Call subTANTO_Get(False)
+
 		' Repeats until the header holds a positive staff code. subTANTO_OK writes a five-digit
 		' code there on success, and CLng turns it back into a number.
 		While CLng(CntHP.mcntHP_NAME(8)) <= 0

@@ -108,7 +108,7 @@ Partial Public Class rptSK0407
             txtPageNum.Visible = False
             lblHifun.Visible = False
         Else
-            txtPageTotal.Visible = False
+            txtPageTotal.Visible = True
             txtPageNum.Visible = True
             lblHifun.Visible = True
         End If

@@ -10,6 +10,7 @@ Public Class JobTests
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             Assert.Equal(処理Mode.新規, genmMode)
+            Assert.Equal("00001", frm.CntHP.mcntHP_NAME(8))
             Assert.Equal("山田 太郎", frm.CntHP.mcntHP_NAME(9))
             Assert.Equal(3, gdtbSNAME_11.Rows.Count)
             Assert.Equal(2, frm.cboTenpo.Items.Count)

@@ -23,14 +23,16 @@ Public Class PrintSettingsTests
             RuleTests.fncIns(11, 101, 20261215, 1, 4901234567894, 4512345678906)
             RuleTests.fncIns(12, 102, 20261215, 1, 4900000000016)
             RuleTests.fncIns(11, 103, 20261215, 1, 4900000000016)
-            Call New System.Data.OracleClient.OracleCommand("UPDATE IDOTZ SET TENPO = 2 WHERE DENP = 103", gobjCommDB.mcnnMate).ExecuteNonQuery()
+            RuleTests.fncIns(11, 104, 20261215, 1, Enumerable.Repeat(4900000000016, 15).ToArray)
+            Call New System.Data.OracleClient.OracleCommand("UPDATE IDOTZ SET TENPO = 2 WHERE DENP >= 103", gobjCommDB.mcnnMate).ExecuteNonQuery()
             Dim lstPages As New List(Of String)
-            gHandlers.Enqueue(Sub(f)
-                                  For Each p In CType(f, frmViewSK0407).Viewer1.Document.Pages
-                                      lstPages.Add(String.Join(vbLf, p.Lines))
-                                  Next
-                                  CType(fncFind(f, "印刷"), Button).PerformClick()
-                              End Sub)
+            Dim subPrint As Action(Of Form) = Sub(f)
+                                                  For Each p In CType(f, frmViewSK0407).Viewer1.Document.Pages
+                                                      lstPages.Add(String.Join(vbLf, p.Lines))
+                                                  Next
+                                                  CType(fncFind(f, "印刷"), Button).PerformClick()
+                                              End Sub
+            gHandlers.Enqueue(subPrint)
             frm.txtTenpo.Text = "1"
             frm.CntFP.cntFkey_Down_Chk(9)
             Assert.Equal(2, lstPages.Count)
@@ -40,10 +42,15 @@ Public Class PrintSettingsTests
             Assert.Equal(3, fncCount("SELECT COUNT(*) FROM IDOTZ WHERE DENPR = 2"))
             Assert.Equal(1, fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = 103"))   '他店の印刷待ちは残る
             frm.CntFP.cntFkey_Down_Chk(9)
-            gHandlers.Enqueue(Sub(f) CType(fncFind(f, "印刷"), Button).PerformClick())
+            lstPages.Clear()
+            gHandlers.Enqueue(subPrint)
             frm.txtTenpo.Text = "2"
             frm.CntFP.cntFkey_Down_Chk(9)
             Assert.Equal(2, fncCount("SELECT DENPR FROM IDOTZ WHERE DENP = 103"))
+            Assert.Equal(3, lstPages.Count)                 '15行の伝票は2頁、頁番号に総頁数が付く
+            Assert.DoesNotMatch(" - ", lstPages(0))
+            Assert.Matches("振替種別 .* 1 - 2\n", lstPages(1))
+            Assert.Matches("振替種別 .* 2 - 2\n", lstPages(2))
             frm.CntFP.cntFkey_Down_Chk(7)                   '変更モードで伝票を表示せずに印刷
             frm.CntFP.cntFkey_Down_Chk(9)
             Assert.Equal({"印刷する伝票はありません。", "印刷する伝票データを検索、選択し、 表示してから行います。"}, gMessages)
