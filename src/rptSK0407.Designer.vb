@@ -1,2 +1,0 @@
-Partial Public Class rptSK0407
-End Class
