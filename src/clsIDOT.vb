@@ -87,7 +87,7 @@ Namespace clsIDOT
         Public mstrPGMID As String = ""
         Public mintM_udt_Max As Integer
         Public mintMB_udt_Max As Integer
-        Public mintM_Raed_Max As Integer
+        Public mintM_Read_Max As Integer
 
         '書込む明細列（TANTO,MEMO,ATEN,TNMTNO,PGMID 以外は Data_M の同名フィールド）
         Private Const C_LINE As String = "ATEN,FRKUBN,TANTO,JAN,KOSU,DKIN,DKINS,UKIN,UKINS,DKEI,DKEIS,UKEI,UKEIS," &
@@ -128,13 +128,13 @@ Namespace clsIDOT
             Try
                 Dim dtb As DataTable = fncTable("SELECT * FROM IDOTZ" & fncKey(True, lst) &
                                                 " AND DELDATE = 0 ORDER BY GYO", lst.ToArray)
-                mintM_Raed_Max = dtb.Rows.Count
-                ReDim mudtM(mintM_Raed_Max)
-                For i As Integer = 1 To mintM_Raed_Max
+                mintM_Read_Max = dtb.Rows.Count
+                ReDim mudtM(mintM_Read_Max)
+                For i As Integer = 1 To mintM_Read_Max
                     mudtM(i) = CType(fncSetFields(mudtM(i), dtb.Rows(i - 1), 3), Data_M)
                     mudtM(i).intLine = i
                 Next
-                Return mintM_Raed_Max > 0
+                Return mintM_Read_Max > 0
             Catch ex As Exception
                 Return False
             End Try

@@ -3,7 +3,7 @@
 '　機能説明：タイトル・システム名・バージョン・店舗・端末・担当者を表示する。
 '　　　　　　（左下はフォーム側の処理区分・プリンタ表示の位置）
 '*************************************************************************************
-Namespace cntHaedPanel
+Namespace cntHeadPanel
 
     Public Class cntHeadPanel
         Inherits UserControl

@@ -726,7 +726,7 @@ Partial Public Class frmSK0407
 			' Upper bounds are passed as highest index, that is the count minus 1.
 			.mintM_udt_Max = mrsMEISAI.MaxMRows - 1
 			.mintMB_udt_Max = .mudtMB.Length - 1
-			.mintM_Raed_Max = gintReadMax
+			.mintM_Read_Max = gintReadMax
 
 		End With
 

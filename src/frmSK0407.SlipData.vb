@@ -363,7 +363,7 @@ Partial Public Class frmSK0407
         Dim j As Integer
         Dim cntMaxTanto As Integer
 
-        gintReadMax = gobjIDOTZ.mintM_Raed_Max
+        gintReadMax = gobjIDOTZ.mintM_Read_Max
 
         ' Five spare slots beyond the lines read give room for the empty input row and for lines
         ' added later without a ReDim.

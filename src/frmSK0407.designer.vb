@@ -12,7 +12,7 @@ Partial Class frmSK0407
         Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSK0407))
         Me.CntFP = New cntFkeyPanel.cntFkeyPanel
-        Me.CntHP = New cntHaedPanel.cntHeadPanel
+        Me.CntHP = New cntHeadPanel.cntHeadPanel
         Me.lbl処理区分 = New System.Windows.Forms.Label
         Me.lblKOSU = New System.Windows.Forms.Label
         Me.lblDKEI = New System.Windows.Forms.Label

@@ -27,7 +27,7 @@ Partial Public Class frmSK0407
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents CntFP As cntFkeyPanel.cntFkeyPanel
-    Friend WithEvents CntHP As cntHaedPanel.cntHeadPanel
+    Friend WithEvents CntHP As cntHeadPanel.cntHeadPanel
     Friend WithEvents lbl処理区分 As System.Windows.Forms.Label
     Friend WithEvents lblKOSU As System.Windows.Forms.Label
     Friend WithEvents lblDKEI As System.Windows.Forms.Label

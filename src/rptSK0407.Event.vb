@@ -8,7 +8,7 @@ Partial Public Class rptSK0407
     ''' layout. A group breaks whenever its field value changes between consecutive rows, so rows
     ''' must arrive sorted by KUBN, TENPO, FRKUBN, DDATE, DENP.
     ''' </summary>
-    Private Sub rptMT0401_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.DataInitialize
+    Private Sub rptSK0407_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.DataInitialize
         ' グループセクション設定（改頁制御など）
         With GroupHeader1
             .DataField = "KUBN"        ' グルーピング項目
