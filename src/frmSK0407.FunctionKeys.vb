@@ -165,12 +165,12 @@ Partial Public Class frmSK0407
 			End With
 
 			'Fキー　表示制御
-			mblnFkeyUse(1) = True
-			mblnFkeyUse(3) = True
-			mblnFkeyUse(6) = True
-			mblnFkeyUse(7) = True
-			mblnFkeyUse(8) = True
-			mblnFkeyUse(9) = True
+			mblnFkeyUse(F終了) = True
+			mblnFkeyUse(F中止) = True
+			mblnFkeyUse(F新規) = True
+			mblnFkeyUse(F変更) = True
+			mblnFkeyUse(F削除) = True
+			mblnFkeyUse(F印刷) = True
 			If genmMode = 処理Mode.新規 Then
 				mblnFkeyUse(F検索) = False
 			Else
@@ -271,8 +271,8 @@ Partial Public Class frmSK0407
 			' Pressing F1, F3 or F13 with the mouse turns off the text boxes' exit check and sets
 			' the cancel flag, so leaving a field this way does not run its validation. Releasing
 			' the button restores both.
-			If intI = 1 Or _
-			   intI = 3 Or _
+			If intI = F終了 Or _
+			   intI = F中止 Or _
 			   intI = F担当 Then
 				NnsTextBox.NnsTextBox.NnsExitCheckSh = False
 				mblnChk_Cancel = True
@@ -292,11 +292,11 @@ Partial Public Class frmSK0407
 
 		Select Case e
 
-			Case 1
+			Case F終了
 				Me.Close()
 				Exit Sub
 
-			Case 3
+			Case F中止
 				Call sub画面初期化(False)
 				CntFP.mcntFPstrMsg = ""
 				CntFP.cntsubFP_Disp(5)
@@ -304,7 +304,7 @@ Partial Public Class frmSK0407
 				'カーソルセット　担当者
 				Call subSetFocus_KeyControl()
 
-			Case 6
+			Case F新規
 				'新規モード
 				genmMode = 処理Mode.新規
 				Call sub処理区分画面設定(genmMode)
@@ -313,7 +313,7 @@ Partial Public Class frmSK0407
 				'Fキーコントロール
 				subFkey_Function()
 
-			Case 7
+			Case F変更
 				Dim frmPassW As FrmPassWard.frmPassW
 				'変更モード
 				frmPassW = Nothing
@@ -341,7 +341,7 @@ Partial Public Class frmSK0407
 
 				subSetFocus_KeyControl()
 
-			Case 8
+			Case F削除
 				Dim frmPassW As FrmPassWard.frmPassW
 				'削除モード
 				frmPassW = Nothing
@@ -365,7 +365,7 @@ Partial Public Class frmSK0407
 				subFkey_Function()
 				subSetFocus_KeyControl()
 
-			Case 9
+			Case F印刷
 				Dim strSQLprint As String
 
 				' New mode prints every slip of the store that the print query selects. Change and
@@ -469,15 +469,15 @@ Partial Public Class frmSK0407
 		' Items 2 to 10 are written back into the XML structure before serializing, so the file
 		' reflects the current item settings.
 		With mXml画面定義
-			.Xml区分 = fncMake1Line(gudt項目Data(2))		'区分
-			.Xml伝票印刷 = fncMake1Line(gudt項目Data(3))	'伝票印刷
-			.Xml振替種別 = fncMake1Line(gudt項目Data(4))	'振替種別
-			.Xml店舗 = fncMake1Line(gudt項目Data(5))		'店舗
-			.Xml担当者 = fncMake1Line(gudt項目Data(6))		'担当者
-			.Xml備考 = fncMake1Line(gudt項目Data(7))		'備考
-			.Xml処理日付 = fncMake1Line(gudt項目Data(8))	'処理日付
-			.Xml伝票日付 = fncMake1Line(gudt項目Data(9))	'伝票日付
-			.Xml伝票番号 = fncMake1Line(gudt項目Data(10))	'伝票番号
+			.Xml区分 = fncMake1Line(gudt項目Data(ctrl区分))		'区分
+			.Xml伝票印刷 = fncMake1Line(gudt項目Data(ctrl伝票印刷))	'伝票印刷
+			.Xml振替種別 = fncMake1Line(gudt項目Data(ctrl振替種別))	'振替種別
+			.Xml店舗 = fncMake1Line(gudt項目Data(ctrl店舗))		'店舗
+			.Xml担当者 = fncMake1Line(gudt項目Data(ctrl担当者))		'担当者
+			.Xml備考 = fncMake1Line(gudt項目Data(ctrl備考))		'備考
+			.Xml処理日付 = fncMake1Line(gudt項目Data(ctrl処理日付))	'処理日付
+			.Xml伝票日付 = fncMake1Line(gudt項目Data(ctrl伝票日付))	'伝票日付
+			.Xml伝票番号 = fncMake1Line(gudt項目Data(ctrl伝票番号))	'伝票番号
 		End With
 
 		serializer.Serialize(fs, mXml画面定義)
@@ -534,24 +534,24 @@ Partial Public Class frmSK0407
 		Select Case enmMode
 
 			Case 処理Mode.新規
-				mblnFkeyUse(1) = False
-				mblnFkeyUse(3) = True
-				mblnFkeyUse(6) = False
-				mblnFkeyUse(7) = False
-				mblnFkeyUse(8) = False
-				mblnFkeyUse(9) = False
+				mblnFkeyUse(F終了) = False
+				mblnFkeyUse(F中止) = True
+				mblnFkeyUse(F新規) = False
+				mblnFkeyUse(F変更) = False
+				mblnFkeyUse(F削除) = False
+				mblnFkeyUse(F印刷) = False
 				mblnFkeyUse(F検索) = False
 				mblnFkeyUse(F実行) = True
 				mblnFkeyUse(F担当) = False
 				mblnFkeyUse(F設定) = False
 
 			Case 処理Mode.変更, 処理Mode.削除
-				mblnFkeyUse(1) = False
-				mblnFkeyUse(3) = True
-				mblnFkeyUse(6) = False
-				mblnFkeyUse(7) = False
-				mblnFkeyUse(8) = False
-				mblnFkeyUse(9) = True
+				mblnFkeyUse(F終了) = False
+				mblnFkeyUse(F中止) = True
+				mblnFkeyUse(F新規) = False
+				mblnFkeyUse(F変更) = False
+				mblnFkeyUse(F削除) = False
+				mblnFkeyUse(F印刷) = True
 				mblnFkeyUse(F検索) = False
 				mblnFkeyUse(F実行) = True
 				mblnFkeyUse(F担当) = False

@@ -41,7 +41,7 @@ Public Class frmSK0407_設定
 	Protected Overrides Sub OnLoad(ByVal e As EventArgs)
 		MyBase.OnLoad(e)
 		dgvItem.Rows.Clear()
-		For intI As Integer = 2 To 10
+		For intI As Integer = ctrl区分 To ctrl伝票番号
 			With gudt項目Data(intI)
 				dgvItem.Rows.Add(.strName, .intLevel, .intInit, .intIndex, .intTabStop, .intFocus, _
 					.strNewSet, .strMemo1, .strMemo2)
@@ -57,7 +57,7 @@ Public Class frmSK0407_設定
 	Private Sub btnYes_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnYes.Click
 		For intI As Integer = 0 To 8
 			Dim objCells As DataGridViewCellCollection = dgvItem.Rows(intI).Cells
-			With gudt項目Data(intI + 2)
+			With gudt項目Data(intI + ctrl区分)
 				.strName = fncStr(objCells(0).EditedFormattedValue)
 				.intLevel = fncInt(objCells(1).EditedFormattedValue)
 				.intInit = fncInt(objCells(2).EditedFormattedValue)
