@@ -372,7 +372,7 @@ Partial Public Class frmSK0407
 				' delete modes print only the slip shown on screen, so a displayed slip is
 				' required.
 				If genmMode = 処理Mode.新規 Then
-					strSQLprint = fncMakePrintSQL(F検索)
+					strSQLprint = fncMakePrintSQL(11)
 				Else
 					If mrsMEISAI.MaxMRows < 1 Then
 						strMsg = "印刷する伝票データを検索、選択し、 表示してから行います。"
@@ -380,13 +380,13 @@ Partial Public Class frmSK0407
 						Exit Sub
 					End If
 
-					strSQLprint = fncMakeNowSQL(F検索)
+					strSQLprint = fncMakeNowSQL(11)
 				End If
 
 				' The printed flag is updated only when the viewer closes with Yes. A cancelled
 				' preview leaves the slips unprinted.
 				If fncPrint(strSQLprint) = True Then
-					Call fncUpdatePrintFlg(F検索)
+					Call fncUpdatePrintFlg(11)
 				End If
 
 				Me.Cursor = Cursors.Default
@@ -964,7 +964,7 @@ Partial Public Class frmSK0407
 		gobjIDOTZ.mintKaisya = gintIni会社
 		gobjIDOTZ.mstrPGMID = gstrPGMID
 
-		' With F検索 (11) as intKUBN, the arguments are 11 and 12, matching the KUBN BETWEEN 11 AND
+		' With 11 as intKUBN, the arguments are 11 and 12, matching the KUBN BETWEEN 11 AND
 		' 12 range used for printing.
 		Return gobjIDOTZ.FncIdotz_Update_DENPR(intKUBN, intKUBN + 1)
 

@@ -44,7 +44,7 @@ Partial Public Class frmSK0407
         Dim lngCD As Long
         Select Case e.KeyCode
             Case Keys.Home  '検索
-                lngCD = fnc検索ByMasterGet(F担当, lbl振替種別NM)                     '2015/07/22
+                lngCD = fnc検索ByMasterGet(13, lbl振替種別NM)                     '2015/07/22
                 ' A result of -1 or less means nothing was picked. The name label is then re-read
                 ' from the code already in the box.
                 If -1 < lngCD Then
@@ -62,7 +62,7 @@ Partial Public Class frmSK0407
         Handles txt振替種別.DoubleClick, lbl振替種別.Click
         Dim lngCD As Long
         If Not txt振替種別.Enabled Then Exit Sub                          '2015/11/25
-        lngCD = fnc検索ByMasterGet(F担当, lbl振替種別NM)                     '2015/07/22
+        lngCD = fnc検索ByMasterGet(13, lbl振替種別NM)                     '2015/07/22
         If -1 < lngCD Then
             txt振替種別.Text = lngCD.ToString()
             txtTenpo.Focus()
@@ -275,7 +275,7 @@ Partial Public Class frmSK0407
         Select Case e.Name
             Case 10
 
-            Case F検索
+            Case 11
                 ' This toggles the delete flag in both the sheet and the row array; the array is
                 ' one-based, so sheet row n is element n + 1. Totals are recalculated after either
                 ' change.

@@ -263,10 +263,10 @@ Partial Public Class frmSK0407
             .mudtKey.intKAISYA = gintIni会社
             .mudtKey.intS_DATE = fncCheck_CInt(txtSDate.Text)
             .mudtKey.intTENPO = fncCheck_CInt(txtTenpo.Text)
-            ' The transfer type code is the combo index plus F検索 (11), so index 0 gives 11 and
-            ' index 1 gives 12. The search dialog and fncGetDenpCount use the same offset, and
+            ' The 区分 code is the combo index plus 11, so index 0 gives 11 and index 1 gives
+            ' 12. The search dialog and fncGetDenpCount use the same offset, and
             ' fnc検索_FrmDENP_GET subtracts it again, so all of them must change together.
-            .mudtKey.intKUBN = cboKUBUN.SelectedIndex + F検索
+            .mudtKey.intKUBN = cboKUBUN.SelectedIndex + 11
             .mudtKey.intATEN = 0
             .mudtKey.intDDATE = fncCheck_CInt(txtDDate.Text)
             .mudtKey.intDENP = fncCheck_CInt(txtDenp.Text)
@@ -426,7 +426,7 @@ Partial Public Class frmSK0407
             .gintInMode = 1
             .gintInDenpNo = 38
             .gintInIKaisya = gintIni会社
-            .gintIn区分 = cboKUBUN.SelectedIndex + F検索
+            .gintIn区分 = cboKUBUN.SelectedIndex + 11
             .gintIn処理日付 = 99999999
             .gintIn伝票日付 = 99999999
             .gintIn店舗 = fncCheck_CInt(txtTenpo.Text)
@@ -440,8 +440,8 @@ Partial Public Class frmSK0407
         If mobjDENP_Get.gblnOutFlag = True Then '//フォームの戻り値確認
 
             With mobjDENP_Get
-                ' Reverses the + F検索 offset used to build the transfer type code.
-                cboKUBUN.SelectedIndex = .gintOut区分 - F検索
+                ' Reverses the + 11 offset used to build the 区分 code.
+                cboKUBUN.SelectedIndex = .gintOut区分 - 11
                 txtSDate.Text = Format(.gintOut処理日付, "0000/00/00")
                 txtDDate.Text = Format(.gintOut伝票日付, "0000/00/00")
                 txt振替種別.Text = .glngOut振替.ToString
@@ -588,7 +588,7 @@ Partial Public Class frmSK0407
             .mudtKey.intKAISYA = gintIni会社
             .mudtKey.intS_DATE = fncCheck_CInt(txtSDate.Text)
             .mudtKey.intTENPO = fncCheck_CInt(txtTenpo.Text)
-            .mudtKey.intKUBN = cboKUBUN.SelectedIndex + F検索
+            .mudtKey.intKUBN = cboKUBUN.SelectedIndex + 11
             ' Without the full key the slip date is sent as 0, so the count can cover several slip
             ' dates. More than one match makes fncGet_1伝票 refuse.
             .mudtKey.intDDATE = CInt(IIf(blnFullKey, intDenpDate, 0))

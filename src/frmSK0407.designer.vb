@@ -111,7 +111,7 @@ Partial Class frmSK0407
         Me.lblUKEI.Location = New System.Drawing.Point(720, 4)
         Me.lblUKEI.Name = "lblUKEI"
         Me.lblUKEI.Size = New System.Drawing.Size(96, 22)
-        Me.lblUKEI.TabIndex = F担当
+        Me.lblUKEI.TabIndex = 13
         Me.lblUKEI.Text = "売価計"
         Me.lblUKEI.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
@@ -541,7 +541,7 @@ Partial Class frmSK0407
         Me.lblSDate.Location = New System.Drawing.Point(780, 4)
         Me.lblSDate.Name = "lblSDate"
         Me.lblSDate.Size = New System.Drawing.Size(108, 22)
-        Me.lblSDate.TabIndex = F実行
+        Me.lblSDate.TabIndex = 12
         Me.lblSDate.Text = "処理日付:"
         Me.lblSDate.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
@@ -553,7 +553,7 @@ Partial Class frmSK0407
         Me.lblBiko.Location = New System.Drawing.Point(236, 76)
         Me.lblBiko.Name = "lblBiko"
         Me.lblBiko.Size = New System.Drawing.Size(128, 22)
-        Me.lblBiko.TabIndex = F検索
+        Me.lblBiko.TabIndex = 11
         Me.lblBiko.Text = "備  考 :"
         Me.lblBiko.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '

@@ -103,10 +103,10 @@ Partial Public Class frmSK0407
 
     Private blnFlgUpKey As Boolean
     ''' <summary>
-    ''' Upper bound is F検索 - 1 = 10, so this holds 11 controls, indexed 0 to 10; changing F検索
-    ''' resizes it.
+    ''' Indexed by the ctrl constants, ctrl区分 to ctrl伝票番号, so the upper bound is
+    ''' ctrl伝票番号 (10).
     ''' </summary>
-    Private mctrlKey(F検索 - 1) As Control
+    Private mctrlKey(ctrl伝票番号) As Control
 
     ''' <summary>
     ''' XMLアクセスクラスのインスタンス
