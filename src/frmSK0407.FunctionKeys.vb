@@ -28,7 +28,6 @@ Partial Public Class frmSK0407
 	'　備    考：
 	'*************************************************************************************
 	Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-		Dim intType As Integer
 		Dim strMsg As String
 
 		' Disabled first so the initial load runs only once.
@@ -52,10 +51,8 @@ Partial Public Class frmSK0407
 		subMF_Index_Get_Tanto(cboTanto)
 		subMF_Index_Get_Bumon(Nothing)
 		subMF_Index_Get_Siire(Nothing)
-		intType = 3
-		subMF_Index_Get_その他名(gdtb季節, intType, Nothing)
-		intType = 8
-		subMF_Index_Get_その他名(gdtbCOLOR, intType, Nothing)
+		subMF_Index_Get_その他名(gdtb季節, 3, Nothing)
+		subMF_Index_Get_その他名(gdtbCOLOR, 8, Nothing)
 
 		'プリンター
 		lblPrinter.Text = fncCheckPrinter(mXml画面定義.XmlMyPrinter.Trim)
@@ -765,7 +762,6 @@ Partial Public Class frmSK0407
 	'/***************************************
 	Private Function fncMake1Line(ByVal udt項目Data As 項目) As String
 		Dim strLine As String
-		strLine = ""
 		strLine = udt項目Data.strName
 		' Fields are comma-separated with fixed widths. For example, level 3 becomes "0003", focus
 		' 12 becomes "00012", and a new-set value "AB" is left-padded to "      AB". A comma

@@ -334,16 +334,15 @@ Partial Public Class frmSK0407
     ''' or with text in a number field, throws, and the caller's Try then ends the program.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, intI As Integer)
-        Dim int As Integer = intI
-        gudt項目Data(int).strName = strData(0)        '項目名
-        gudt項目Data(int).intLevel = strData(1)    'レベル
-        gudt項目Data(int).intInit = strData(2)    '初期表示
-        gudt項目Data(int).intIndex = strData(3)    'タブインデックス
-        gudt項目Data(int).intTabStop = strData(4) 'タブ移動
-        gudt項目Data(int).intFocus = strData(5)     'フォーカス可
-        gudt項目Data(int).strNewSet = strData(6).Trim   '新規登録時セット
-        gudt項目Data(int).strMemo1 = strData(7).Trim.TrimEnd    '見出名称
-        gudt項目Data(int).strMemo2 = strData(8).TrimEnd         '見出名称
+        gudt項目Data(intI).strName = strData(0)        '項目名
+        gudt項目Data(intI).intLevel = strData(1)    'レベル
+        gudt項目Data(intI).intInit = strData(2)    '初期表示
+        gudt項目Data(intI).intIndex = strData(3)    'タブインデックス
+        gudt項目Data(intI).intTabStop = strData(4) 'タブ移動
+        gudt項目Data(intI).intFocus = strData(5)     'フォーカス可
+        gudt項目Data(intI).strNewSet = strData(6).Trim   '新規登録時セット
+        gudt項目Data(intI).strMemo1 = strData(7).Trim.TrimEnd    '見出名称
+        gudt項目Data(intI).strMemo2 = strData(8).TrimEnd         '見出名称
     End Sub
 
 #End Region
@@ -370,13 +369,12 @@ Partial Public Class frmSK0407
         NnsTxt.Visible = False
         If lblコメント IsNot Nothing Then lblコメント.Visible = False
 
-        Dim int As Integer = intI
-        If gudt項目Data(int).intLevel > 0 Then
+        If gudt項目Data(intI).intLevel > 0 Then
             If lbl項目名 IsNot Nothing Then lbl項目名.Visible = True
             NnsTxt.Visible = True
-            If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(int).strName)    '項目名
-            NnsTxt.TabIndex = gudt項目Data(int).intIndex          'タブインデックス
-            NnsTxt.TabStop = gudt項目Data(int).intTabStop        'タブ移動
+            If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(intI).strName)    '項目名
+            NnsTxt.TabIndex = gudt項目Data(intI).intIndex          'タブインデックス
+            NnsTxt.TabStop = gudt項目Data(intI).intTabStop        'タブ移動
             If lblコメント IsNot Nothing Then lblコメント.Visible = True
 
         End If

@@ -113,7 +113,6 @@ Partial Public Class frmSK0407
                                ByVal intReadMax As Integer)
         Dim i As Integer
         Dim j As Integer
-        Dim strWork As String = ""
 
 
         ' One grid row more than the lines read leaves an empty row at the bottom for input. Loops
@@ -206,7 +205,6 @@ Partial Public Class frmSK0407
     '//(注意)　小数点以下は表示上で処理する
     '//          計算は少数点以下でする
     Private Sub subTotal_Mrs()
-        Dim i As Integer
         Dim j As Integer
         Dim k As Integer
 
@@ -219,8 +217,7 @@ Partial Public Class frmSK0407
 
         '//=======================================================================
         For k = 0 To Me.mrsMEISAI.MaxMRows - 2
-            i = k + 1
-            j = i
+            j = k + 1
             If 0 = gudtMeisai(j).intchkDelete Then
                 decTotal_KOSU = decTotal_KOSU + gudtMeisai(j).decKOSU
                 decTotal_DKIN = decTotal_DKIN + gudtMeisai(j).decDKEI
@@ -247,12 +244,7 @@ Partial Public Class frmSK0407
         Dim k As Integer
 
         Const RTN_OK As Integer = 0
-        Const RTN_NG As Integer = 1
 
-        j = 0
-        i = 0
-        Dim udtIDOT_M As New List(Of clsIDOT.ClsIDOT.Data_M)
-        k = 0
         If Me.chkPrint.Checked = True Then
             k = 1
         Else
@@ -283,7 +275,6 @@ Partial Public Class frmSK0407
                 End If
                 gudtMeisai(i).intDENPR = k
             Next j
-            ReDim .mudtM(gudtMeisai.Length)
             ReDim .mudtMB(0)
             ' Arrays are reference types, so after this .mudtM and gudtMeisai are the same array.
             ' Later edits to gudtMeisai show up in the data to be saved.
@@ -322,7 +313,6 @@ Partial Public Class frmSK0407
     '// 戻り：伝票単位の取得がOKのときTrue,Falseのときは該当なし
     '//**********************************************************
     Private Function fncGet_1伝票(ByVal blnFullKey As Boolean) As Boolean
-        Dim j As Integer
         Dim intDE_Max As Integer
         Dim strMSG As String
         fncGet_1伝票 = False
@@ -357,11 +347,6 @@ Partial Public Class frmSK0407
     '// 機能:1伝票の表示
     '//**********************************************************
     Private Sub sub表示_1伝票()
-
-        Dim strMSG As String = ""
-        Dim i As Integer
-        Dim j As Integer
-        Dim cntMaxTanto As Integer
 
         gintReadMax = gobjIDOTZ.mintM_Read_Max
 
@@ -418,10 +403,8 @@ Partial Public Class frmSK0407
 
     Private Function fnc検索_FrmDENP_GET() As Boolean
         fnc検索_FrmDENP_GET = False
-        Dim objFrmSK_DENP_GET As frmSK_DENP_GET.mFrmSK_DENP_GET
 
-        objFrmSK_DENP_GET = mobjDENP_Get
-        With objFrmSK_DENP_GET
+        With mobjDENP_Get
             .mcnnMate = gobjCommDB.mcnnMate '//データベースセット
             .gintInMode = 1
             .gintInDenpNo = 38
@@ -474,14 +457,11 @@ Partial Public Class frmSK0407
                     Optional ByVal lblNM As Label = Nothing) As Long
 
         Dim lngReturn As Long
-        Dim j As Integer
-        Dim frmWork As frmMASTER_GET.mfrmMASTER_GET
 
 
         lngReturn = -1
 
-        frmWork = gFrmMs_Get
-        With frmWork
+        With gFrmMs_Get
             .mblnInCond1_Flag = False
             .mstrInCond1_Name = ""
             .mlngInCond1_From = 0
@@ -591,7 +571,7 @@ Partial Public Class frmSK0407
             .mudtKey.intKUBN = cboKUBUN.SelectedIndex + 11
             ' Without the full key the slip date is sent as 0, so the count can cover several slip
             ' dates. More than one match makes fncGet_1伝票 refuse.
-            .mudtKey.intDDATE = CInt(IIf(blnFullKey, intDenpDate, 0))
+            .mudtKey.intDDATE = If(blnFullKey, intDenpDate, 0)
             .mudtKey.intDENP = fncCheck_CInt(txtDenp.Text)
 
         End With
