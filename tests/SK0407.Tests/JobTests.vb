@@ -1,12 +1,12 @@
 Imports System.IO
 
 '*****************************************************************************
-'　ジョブ（J1～J10）の通しテスト
+'　ジョブ（起動・担当者・新規・変更・削除・行取消・中止と終了）の通しテスト
 '*****************************************************************************
 Public Class JobTests
 
     <Fact>
-    Public Sub J1_起動で新規モードの画面とマスターが揃う()
+    Public Sub 起動で新規モードの画面とマスターが揃う()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             Assert.Equal(処理Mode.新規, genmMode)
@@ -28,7 +28,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J2_担当者F13で検索とパスワードを経て切替わる()
+    Public Sub 担当者F13で検索とパスワードを経て切替わる()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             'パスワード違い：メッセージの後に検索が開き直す（閉じる）、担当者は元のまま
@@ -59,7 +59,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J2_未登録の担当者は名称に示し検索を開く()
+    Public Sub 未登録の担当者は名称に示し検索を開く()
         Dim strIni As String = Path.Combine(fncSetupEnv(), "INI", "共通設定.xml")
         File.WriteAllText(strIni, File.ReadAllText(strIni).Replace("<Xml担当者>1<", "<Xml担当者>8<"))
         Dim strTitle As String = ""
@@ -77,7 +77,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_新規伝票を入力してF12で登録する()
+    Public Sub 新規伝票を入力してF12で登録する()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             subKeys(frm, "100")
@@ -115,7 +115,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_振替種別_店舗_担当者はコンボから続けて選べる()
+    Public Sub 振替種別_店舗_担当者はコンボから続けて選べる()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             Dim cbos() As ComboBox = {frm.cbo振替種別, frm.cboTenpo, frm.cboTanto}
@@ -137,7 +137,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_キー未入力_明細無し_既存伝票_商品未登録_同一JANはエラー()
+    Public Sub キー未入力_明細無し_既存伝票_商品未登録_同一JANはエラー()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             frm.txtDenp.Text = "101"
@@ -167,7 +167,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_キー項目の未登録と伝票番号の空はエラー()
+    Public Sub キー項目の未登録と伝票番号の空はエラー()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             frm.cboKUBUN.SelectedIndex = 0
@@ -187,7 +187,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_変更で伝票を読込み数量を書換える()
+    Public Sub 変更で伝票を読込み数量を書換える()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             subRegister(frm, "200", "4901234567894")
@@ -213,7 +213,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_パスワード違いはモードそのまま_同じ番号の伝票が複数ならF11で選ぶ()
+    Public Sub パスワード違いはモードそのまま_同じ番号の伝票が複数ならF11で選ぶ()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             gintIni伝票変更Pass = 1234
@@ -248,7 +248,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J5_削除した伝票は読込めない()
+    Public Sub 削除した伝票は読込めない()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             subRegister(frm, "300", "4901234567894", "4512345678906")
@@ -272,7 +272,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J6_取消した行は合計と登録から外れる()
+    Public Sub 取消した行は合計と登録から外れる()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             subKeys(frm, "400")
@@ -297,7 +297,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J10_F3で画面を戻しF1で終了して担当者を保存する()
+    Public Sub F3で画面を戻しF1で終了して担当者を保存する()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             subKeys(frm, "500")

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 
 '*****************************************************************************
-'　ジョブ J7 印刷・J8 画面設定・J9 明細の商品検索とチェックデジット
+'　ジョブ 印刷・画面設定・明細の商品検索とチェックデジット
 '*****************************************************************************
 Public Class PrintSettingsTests
 
@@ -17,7 +17,7 @@ Public Class PrintSettingsTests
     End Function
 
     <Fact>
-    Public Sub J7_印刷待ちの伝票をプレビューし印刷済にする()
+    Public Sub 印刷待ちの伝票をプレビューし印刷済にする()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             RuleTests.fncIns(11, 101, 20261215, 1, 4901234567894, 4512345678906)
@@ -60,7 +60,7 @@ Public Class PrintSettingsTests
     End Sub
 
     <Fact>
-    Public Sub J8_設定画面の登録で項目を隠しガイドを変え_取消では変えない()
+    Public Sub 設定画面の登録で項目を隠しガイドを変え_取消では変えない()
         Dim frm As frmSK0407 = fncOpenForm()
         Dim strXml As String = Path.Combine(gstrAPL_PATH, "INI", "SK0407_振替入力.xml")
         Try
@@ -95,7 +95,7 @@ Public Class PrintSettingsTests
     End Sub
 
     <Fact>
-    Public Sub J9_JANセルのEndでチェックデジット_Homeで商品検索()
+    Public Sub JANセルのEndでチェックデジット_Homeで商品検索()
         Dim frm As frmSK0407 = fncOpenForm()
         Try
             frm.txt振替種別.Text = "1"
