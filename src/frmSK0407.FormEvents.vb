@@ -1,6 +1,6 @@
 Imports GrapeCity.Win.ElTabelle
 Imports GrapeCity.Win.MultiRow
-Imports ActiveReports.DataInitialize
+Imports DataDynamics.ActiveReports
 
 Partial Public Class frmSK0407
     Inherits System.Windows.Forms.Form
