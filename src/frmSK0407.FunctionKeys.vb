@@ -104,7 +104,7 @@ Partial Public Class frmSK0407
 		Dim i As Integer
 
 		' mblnFkeyUse must hold indexes 1 to 24.
-		For i = 1 To 24
+		For i = ctrlF_1 To ctrlF_24
 			CntFP.mcntFPintF_FUNC(i) = mblnFkeyUse(i)
 		Next
 
